@@ -97,10 +97,9 @@ ByVal fuWinIni As Integer) As Integer
 
             Try
                 Call Reg_info_load()
-                ' GetValue defaults to 1, so a missing Autoload value counts as on. Setting
-                ' Checked raises CheckedChanged, which rewrites the Run entry and tries the copy
-                ' again.
-                If CBool(dir_images.GetValue("Autoload", 1)) Then
+                ' A missing Autoload value counts as off. Setting Checked raises CheckedChanged,
+                ' which rewrites the Run entry and tries the copy again.
+                If CBool(dir_images.GetValue("Autoload", 0)) Then
                     chk_auto_start.Checked = True
                     Timer1.Enabled = True
                     Timer1.Start()
