@@ -27,7 +27,7 @@ ByVal fuWinIni As Integer) As Integer
 
     ''' <summary>
     ''' txt_time must hold a number. With neither radio button checked, the value is taken as
-    ''' seconds. The counters are not reset here.
+    ''' seconds. The counters are reset, so the rotation starts again from the first image.
     ''' </summary>
     Private Sub btnSetWallpaper_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetWallpaper.Click
         Timer1.Enabled = True
@@ -41,6 +41,8 @@ ByVal fuWinIni As Integer) As Integer
             dblWallChange = CDbl(txt_time.Text)
         End If
 
+        dblCount = 0
+        dblListItem = 0
         Timer1.Start()
         NotifyIcon1.Visible = True
         Me.WindowState = FormWindowState.Minimized
@@ -150,19 +152,13 @@ ByVal fuWinIni As Integer) As Integer
                 ElseIf dblCount = dblWallChange Then
 
                     dblListItem += 1
-                    If dblListItem < lst_images.Items.Count Then
-                        pic.Image = Image.FromFile(lst_images.Items(dblListItem).ToString)
-                        ImagePath2 = Application.StartupPath + "\image.bmp"
-                        pic.Image.Save(ImagePath2, System.Drawing.Imaging.ImageFormat.Bmp)
-                        SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, ImagePath2, SPIF_UPDATEINIFILE)
-                        dblCount = 0
-                    Else
-                        ' Setting -1 makes the next advance land on item 0. From here on, each
-                        ' change comes after 5 ticks instead of the user's interval.
-                        dblListItem = -1
-                        dblCount = 0
-                        dblWallChange = 5
-                    End If
+                    ' After the last image the rotation comes back to the first.
+                    If dblListItem >= lst_images.Items.Count Then dblListItem = 0
+                    pic.Image = Image.FromFile(lst_images.Items(dblListItem).ToString)
+                    ImagePath2 = Application.StartupPath + "\image.bmp"
+                    pic.Image.Save(ImagePath2, System.Drawing.Imaging.ImageFormat.Bmp)
+                    SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, ImagePath2, SPIF_UPDATEINIFILE)
+                    dblCount = 0
                 End If
             End If
 
