@@ -56,8 +56,7 @@ ByVal fuWinIni As Integer) As Integer
         dir_images.SetValue("Piclocation", image_directory.SelectedPath)
         files = FileIO.FileSystem.GetFiles(image_directory.SelectedPath,
         FileIO.SearchOption.SearchAllSubDirectories, "*.jpg")
-        ' Files are appended without clearing the list, so picking a second folder adds to the
-        ' first.
+        lst_images.Items.Clear()
         For Each item In files
             lst_images.Items.Add(item)
         Next
@@ -175,6 +174,7 @@ ByVal fuWinIni As Integer) As Integer
 
 
     Private Sub ExitToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExitToolStripMenuItem.Click
+        NotifyIcon1.Visible = False
         End
     End Sub
 
