@@ -76,8 +76,9 @@ Public Class Form1Tests
         Dim expected = Listed().Concat(Listed().Take(2)).ToList()
         Dim seen As New List(Of String), gaps As New List(Of Double), clock = Stopwatch.StartNew()
         Pump(8, Function()
-                    If File.Exists(wallpaper) AndAlso (seen.Count = 0 OrElse Shown() <> seen.Last) Then
-                        seen.Add(Shown())
+                    Dim colour = If(File.Exists(wallpaper), Shown(), Nothing)
+                    If colour IsNot Nothing AndAlso (seen.Count = 0 OrElse colour <> seen.Last) Then
+                        seen.Add(colour)
                         gaps.Add(clock.Elapsed.TotalSeconds)
                         clock.Restart()
                     End If
