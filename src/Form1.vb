@@ -27,9 +27,14 @@ ByVal fuWinIni As Integer) As Integer
 
     ''' <summary>
     ''' txt_time must hold a number. With neither radio button checked, the value is taken as
-    ''' seconds. The counters are reset, so the rotation starts again from the first image.
+    ''' seconds. The interval is stored for a start at login. The counters are reset, so the
+    ''' rotation starts again from the first image.
     ''' </summary>
     Private Sub btnSetWallpaper_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetWallpaper.Click
+        If Not IsNumeric(txt_time.Text) Then
+            MsgBox("Please enter the time as a number")
+            Exit Sub
+        End If
         Timer1.Enabled = True
         If rdo_hour.Checked = True Then
             rdo_minutes.Checked = False
@@ -41,6 +46,8 @@ ByVal fuWinIni As Integer) As Integer
             dblWallChange = CDbl(txt_time.Text)
         End If
 
+        Call Reg_info_load()
+        dir_images.SetValue("Interval", dblWallChange)
         dblCount = 0
         dblListItem = 0
         Timer1.Start()
@@ -52,7 +59,7 @@ ByVal fuWinIni As Integer) As Integer
         Dim item As String
         Call Reg_info_load()
         image_directory.RootFolder = Environment.SpecialFolder.MyPictures
-        image_directory.ShowDialog()
+        If image_directory.ShowDialog() <> DialogResult.OK Then Exit Sub
         dir_images.SetValue("Piclocation", image_directory.SelectedPath)
         files = FileIO.FileSystem.GetFiles(image_directory.SelectedPath,
         FileIO.SearchOption.SearchAllSubDirectories, "*.jpg")
@@ -76,8 +83,8 @@ ByVal fuWinIni As Integer) As Integer
         ElseIf chk_auto_start.Checked = False Then
             Call Reg_info_load()
             dir_images.SetValue("Autoload", (0))
-            CurUser.DeleteValue("WPC")
-            My.Computer.FileSystem.DeleteFile("C:\WINDOWS\wallpaperchanger.exe")
+            CurUser.DeleteValue("WPC", False)
+            If My.Computer.FileSystem.FileExists("C:\WINDOWS\wallpaperchanger.exe") Then My.Computer.FileSystem.DeleteFile("C:\WINDOWS\wallpaperchanger.exe")
 
         End If
 
@@ -99,9 +106,11 @@ ByVal fuWinIni As Integer) As Integer
             Try
                 Call Reg_info_load()
                 ' A missing Autoload value counts as off. Setting Checked raises CheckedChanged,
-                ' which rewrites the Run entry and tries the copy again.
+                ' which rewrites the Run entry and tries the copy again. The timer runs on the
+                ' interval that Start stored.
                 If CBool(dir_images.GetValue("Autoload", 0)) Then
                     chk_auto_start.Checked = True
+                    dblWallChange = CDbl(dir_images.GetValue("Interval", 0))
                     Timer1.Enabled = True
                     Timer1.Start()
                 ElseIf CBool(dir_images.GetValue("Autoload", 0)) Then
@@ -114,10 +123,15 @@ ByVal fuWinIni As Integer) As Integer
         Catch ex As Exception
             MsgBox("Please select your wallpaper location")
             image_directory.RootFolder = Environment.SpecialFolder.MyPictures
-            image_directory.ShowDialog()
+            If image_directory.ShowDialog() <> DialogResult.OK Then Exit Sub
             Call Reg_info_load()
             dir_images.SetValue("Piclocation", image_directory.SelectedPath)
             dir_images.Close()
+            files = FileIO.FileSystem.GetFiles(image_directory.SelectedPath,
+            FileIO.SearchOption.SearchAllSubDirectories, "*.jpg")
+            For Each item In files
+                lst_images.Items.Add(item)
+            Next
         End Try
     End Sub
 
@@ -130,8 +144,7 @@ ByVal fuWinIni As Integer) As Integer
         Dim ImagePath As String
         Dim ImagePath2 As String
 
-        ' Any failure skips the rest of the tick, including the count increment, so the same step
-        ' runs again on the next tick.
+        ' Any failure stops the timer and is shown to the user.
         Try
 
             If lst_images.Items.Count > 0 Then
@@ -163,7 +176,8 @@ ByVal fuWinIni As Integer) As Integer
 
             dblCount += 1
         Catch ex As Exception
-
+            Timer1.Enabled = False
+            MsgBox(ex.Message)
         End Try
 
     End Sub

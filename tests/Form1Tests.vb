@@ -29,12 +29,16 @@ Public Class Form1Tests
         Directory.Delete(pictures, True)
     End Sub
 
-    <Fact>
-    Sub FirstStartAsksForTheFolderAndStoresIt()
-        Answer(Path.GetFileName(pictures))
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Sub FirstStartAsksForTheFolderAndStoresIt(picked As Boolean)
+        Jpg("Red")
+        Answer(If(picked, Path.GetFileName(pictures), Nothing))
         form.Show()
         Assert.Equal({"Please select your wallpaper location"}, messages)
-        Assert.Equal(pictures, Stored("Piclocation"))
+        Assert.Equal(If(picked, pictures, Nothing), Stored("Piclocation"))
+        Assert.Equal(If(picked, {"Red"}, {}), Listed())
     End Sub
 
     <Theory>
@@ -68,6 +72,32 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Sub StartAsksForTheTimeAsANumber()
+        Store("Piclocation", pictures)
+        form.Show()
+        Answer()
+        Start("")
+        Assert.Equal({"Please enter the time as a number"}, messages)
+        Assert.False(form.Timer1.Enabled)
+    End Sub
+
+    <Fact>
+    Sub StartAtLoginRotatesOnTheIntervalOfTheLastStart()
+        Jpg("Red") : Jpg("Lime")
+        Store("Piclocation", pictures)
+        form.Show()
+        Start("1")
+        form.chk_auto_start.Checked = True
+        form.Dispose()
+        Using login As New Form1
+            login.Show()
+            Dim second = Path.GetFileNameWithoutExtension(login.lst_images.Items(1))
+            Pump(3.5, Function() File.Exists(wallpaper) AndAlso Shown() = second)
+            Assert.Equal(second, Shown())
+        End Using
+    End Sub
+
+    <Fact>
     Sub RotationSetsEachImageInTurnAndComesBackToTheFirst()
         Jpg("Red") : Jpg("Lime") : Jpg("Blue")
         Store("Piclocation", pictures)
@@ -90,6 +120,18 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Sub RotationStopsAndSaysSoWhenAnImageCannotBeRead()
+        File.WriteAllText(Path.Combine(pictures, "broken.jpg"), "")
+        Store("Piclocation", pictures)
+        form.Show()
+        Answer()
+        Start("1")
+        Pump(2, Function() messages.Count > 0)
+        Assert.Single(messages)
+        Assert.False(form.Timer1.Enabled)
+    End Sub
+
+    <Fact>
     Sub StartAgainWithASmallerTimeStillChangesTheWallpaper()
         Jpg("Red") : Jpg("Lime")
         Store("Piclocation", pictures)
@@ -101,30 +143,34 @@ Public Class Form1Tests
         Assert.Equal(Listed()(1), Shown())
     End Sub
 
-    <Fact>
-    Sub RunAtStartupWritesAndRemovesTheRunEntry()
-        File.Copy(GetType(Form1).Assembly.Location, "wallpaperchanger.exe")
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Sub RunAtStartupWritesAndRemovesTheRunEntry(copied As Boolean)
+        If copied Then File.Copy(GetType(Form1).Assembly.Location, "wallpaperchanger.exe")
         Store("Piclocation", pictures)
         form.Show()
         form.chk_auto_start.Checked = True
         Assert.Equal(1, Stored("Autoload"))
         Assert.Equal("C:\WINDOWS\wallpaperchanger.exe", run.GetValue("WPC"))
-        Assert.True(File.Exists("C:\WINDOWS\wallpaperchanger.exe"))
+        Assert.Equal(copied, File.Exists("C:\WINDOWS\wallpaperchanger.exe"))
         form.chk_auto_start.Checked = False
         Assert.Equal(0, Stored("Autoload"))
         Assert.Null(run.GetValue("WPC"))
         Assert.False(File.Exists("C:\WINDOWS\wallpaperchanger.exe"))
     End Sub
 
-    <Fact>
-    Sub SetWallpaperDirectoryReplacesTheList()
+    <Theory>
+    <InlineData("B", "Blue Lime")>
+    <InlineData(Nothing, "Red")>
+    Sub SetWallpaperDirectoryReplacesTheListUnlessCancelled(folder As String, names As String)
         Jpg("A/Red") : Jpg("B/Lime") : Jpg("B/Blue")
         Store("Piclocation", Path.Combine(pictures, "A"))
         form.Show()
-        Answer(Path.GetFileName(pictures) + "/B")
+        Answer(If(folder Is Nothing, Nothing, Path.GetFileName(pictures) + "/" + folder))
         form.btnbrowse.PerformClick()
-        Assert.Equal(Path.Combine(pictures, "B"), Stored("Piclocation"))
-        Assert.Equal({"Blue", "Lime"}, Listed().OrderBy(Function(name) name))
+        Assert.Equal(Path.Combine(pictures, If(folder, "A")), Stored("Piclocation"))
+        Assert.Equal(names.Split(" "c), Listed().OrderBy(Function(name) name))
     End Sub
 
     <Fact>
@@ -215,7 +261,7 @@ Public Class Form1Tests
     End Sub
 
     ' Answers each modal window as a user would: a message is read and closed, and the folder
-    ' dialog picks the folder (a path below My Pictures).
+    ' dialog picks the folder (a path below My Pictures), or is cancelled when none is given.
     Sub Answer(Optional folder As String = Nothing)
         AddHandler answerer.Tick,
             Sub()
@@ -223,7 +269,7 @@ Public Class Form1Tests
                     Dim tree = Controls(dialog).OfType(Of TreeView).FirstOrDefault()
                     If tree Is Nothing Then
                         messages.Add(dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog))
-                    Else
+                    ElseIf folder IsNot Nothing Then
                         Dim node = tree.Nodes(0)
                         For Each part In folder.Split("/"c)
                             node.Expand()
@@ -231,7 +277,7 @@ Public Class Form1Tests
                         Next
                         tree.SelectedNode = node
                     End If
-                    Controls(dialog).OfType(Of Button).First(Function(button) button.Text = "OK").PerformClick()
+                    Controls(dialog).OfType(Of Button).First(Function(button) button.Text = If(tree Is Nothing OrElse folder IsNot Nothing, "OK", "Cancel")).PerformClick()
                 Next
             End Sub
         answerer.Start()
