@@ -192,7 +192,7 @@ ByVal fuWinIni As Integer) As Integer
         End
     End Sub
 
-    Private Sub NotifyIcon1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NotifyIcon1.MouseDoubleClick
+    Private Sub NotifyIcon1_MouseDoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NotifyIcon1.MouseDoubleClick
         Me.WindowState = FormWindowState.Normal
         Me.ShowInTaskbar = True
         NotifyIcon1.Visible = False
