@@ -142,7 +142,6 @@ ByVal fuWinIni As Integer) As Integer
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim ImagePath As String
-        Dim ImagePath2 As String
 
         ' Any failure stops the timer and is shown to the user.
         Try
@@ -167,9 +166,9 @@ ByVal fuWinIni As Integer) As Integer
                     ' After the last image the rotation comes back to the first.
                     If dblListItem >= lst_images.Items.Count Then dblListItem = 0
                     pic.Image = Image.FromFile(lst_images.Items(dblListItem).ToString)
-                    ImagePath2 = Application.StartupPath + "\image.bmp"
-                    pic.Image.Save(ImagePath2, System.Drawing.Imaging.ImageFormat.Bmp)
-                    SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, ImagePath2, SPIF_UPDATEINIFILE)
+                    ImagePath = Application.StartupPath + "\image.bmp"
+                    pic.Image.Save(ImagePath, System.Drawing.Imaging.ImageFormat.Bmp)
+                    SystemParametersInfo(SPI_SETDESKWALLPAPER, 0, ImagePath, SPIF_UPDATEINIFILE)
                     dblCount = 0
                 End If
             End If
