@@ -72,7 +72,7 @@ ByVal fuWinIni As Integer) As Integer
     Private Sub chk_auto_start_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chk_auto_start.CheckedChanged
         If chk_auto_start.Checked = True Then
             Call Reg_info_load()
-            dir_images.SetValue("Autoload", (1))
+            dir_images.SetValue("Autoload", 1)
             CurUser.SetValue("WPC", "C:\WINDOWS\wallpaperchanger.exe")
             ' The Run entry is written before this copy, and copy errors are ignored, including an
             ' existing target file.
@@ -82,7 +82,7 @@ ByVal fuWinIni As Integer) As Integer
             End Try
         ElseIf chk_auto_start.Checked = False Then
             Call Reg_info_load()
-            dir_images.SetValue("Autoload", (0))
+            dir_images.SetValue("Autoload", 0)
             CurUser.DeleteValue("WPC", False)
             If My.Computer.FileSystem.FileExists("C:\WINDOWS\wallpaperchanger.exe") Then My.Computer.FileSystem.DeleteFile("C:\WINDOWS\wallpaperchanger.exe")
 
